@@ -1,0 +1,104 @@
+Imports QBXMLRPLib
+Imports System.Threading
+''' <summary>
+''' Holds one process-wide QuickBooks connection and session ticket. An empty ticket means no
+''' session is open.
+''' </summary>
+Public Module utility
+    'the quickbooks request processor
+    Public g_RP As RequestProcessor
+    Public g_application As application
+    Dim _ticket As String
+    Dim _companyfilename As String
+    Public g_stopping As Boolean = False
+    
+    Sub StartQBSession(ByVal v_filename As String)
+        
+        Dim m_AppID As String
+        Dim m_AppName As String
+        Dim m_Mode As Integer
+        'start a session with quickbooks and store the ticket
+        If _ticket = "" Then
+            m_AppID = My.Settings.QuickBooksApplicationId
+            m_AppName = My.Settings.QuickBooksApplicationName
+
+            _companyfilename = v_filename
+            m_Mode = 2
+            'start 
+            If g_RP Is Nothing Then
+                g_RP = New RequestProcessor
+                g_RP.OpenConnection(m_AppID, m_AppName)
+                _ticket = g_RP.BeginSession(_companyfilename, CType(m_Mode, QBFileMode))
+
+
+            End If
+
+        End If
+    End Sub
+
+    Public Function EndQBSession() As Boolean
+        'close the real quickbooks connection
+        Dim t As String
+        Try
+
+            ' The ticket is cleared before ending the session, so CheckTicket reports no session
+            ' even if EndSession throws.
+            t = _ticket
+            _ticket = ""
+            If t <> "" Then
+                g_RP.EndSession(t)
+                g_RP.CloseConnection()
+            End If
+
+        Catch ex As Exception
+            g_application.LogError(ex)
+        Finally
+            g_RP = Nothing
+        End Try
+
+    End Function
+
+    Public Sub DoRequest(ByRef v_requestxml As String, ByRef v_responsexml As String)
+
+        Try
+            ' Polls every 100 ms for up to 30 seconds for a ticket before trying to start a
+            ' session itself.
+            Dim BusyTime As Date = DateAdd(DateInterval.Second, 30, Date.Now)
+            Threading.Thread.Sleep(100)
+            While _ticket = ""
+                'timeout 30 seconds
+                If DateDiff(DateInterval.Second, Date.Now, BusyTime) > 0 Then
+                    Threading.Thread.Sleep(100)
+                Else
+                    StartQBSession(g_application.QuickBooksFilePath)
+                    ' The deadline is renewed after each start attempt, so the loop keeps waiting
+                    ' and retrying while the ticket stays empty.
+                    BusyTime = DateAdd(DateInterval.Second, 30, Date.Now)
+                    If DateDiff(DateInterval.Second, Date.Now, BusyTime) > 0 Then
+                        Threading.Thread.Sleep(100)
+                    Else
+                        Throw New Exception("QuickBooks Session Could not be started")
+                    End If
+
+                End If
+
+            End While
+
+            v_responsexml = g_RP.ProcessRequest(_ticket, v_requestxml)
+        Catch ex As Exception
+            ' Only an invalid-ticket error reopens the session. The request is not resent, and
+            ' v_responsexml is left as it was for every exception.
+            If ex.Message = "The ticket parameter is invalid." Then
+                EndQBSession()
+                g_application.LogError(ex)
+                StartQBSession(g_application.QuickBooksFilePath)
+            End If
+
+        End Try
+
+    End Sub
+    Public Function CheckTicket() As Boolean
+        Return (_ticket <> "")
+    End Function
+
+End Module
