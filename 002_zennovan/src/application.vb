@@ -354,6 +354,41 @@ Partial Public Class application
 
     End Sub
 
+    Private Sub Load()
+        If Not IO.File.Exists(_location) Then
+            Return
+        End If
+
+        ' Fields are filled directly, since the property setters would save the file again.
+        Dim v_xmldocument As New Xml.XmlDocument
+        v_xmldocument.Load(_location)
+        Dim v_section As Xml.XmlElement = v_xmldocument.DocumentElement
+
+        _corporateID = v_section("CorporateID").InnerText
+        _webkey = New System.Guid(v_section("WebKey").InnerText)
+        _salestaxaccount = v_section("SalesTaxAccount").InnerText
+
+        ' The lone Store of -1 has no StoreID child, so it gives an empty list.
+        _stores = New List(Of zennovan.obvilix.Store)
+        For Each v_store As Xml.XmlElement In v_section("Stores").SelectNodes("Store[StoreID]")
+            Dim s As New zennovan.obvilix.Store
+            s.StoreID = CInt(v_store("StoreID").InnerText)
+            s.StoreName = v_store("StoreName").InnerText
+            _stores.Add(s)
+        Next
+
+        _synchfrequency = v_section("SynchFrequency").InnerText
+
+        If v_section("LastRunDate") IsNot Nothing Then
+            _rundate = Convert.ToDateTime(v_section("LastRunDate").InnerText)
+        End If
+
+        If v_section("QuickBooksFileName") IsNot Nothing Then
+            _quickbooksfilename = v_section("QuickBooksFileName").InnerText
+        End If
+
+    End Sub
+
     Public Function Contains(ByVal otherStore As zennovan.obvilix.Store) As Boolean
         If (Stores IsNot Nothing) Then
             For Each s As zennovan.obvilix.Store In Stores

@@ -16,6 +16,21 @@ Namespace obvilix
 
         '''<remarks/>
         SalesTax
+
+        '''<remarks/>
+        SalesItem
+
+        '''<remarks/>
+        SoftwareItem
+
+        '''<remarks/>
+        Payment
+
+        '''<remarks/>
+        IncomeTypeIncome
+
+        '''<remarks/>
+        IncomeTypeAsset
     End Enum
 
     '''<remarks/>
@@ -40,6 +55,231 @@ Namespace obvilix
             End Get
             Set(ByVal value As Customer())
                 Me.listField = value
+            End Set
+        End Property
+    End Class
+
+    '''<remarks/>
+    <System.Serializable(), _
+     System.CodeDom.Compiler.GeneratedCodeAttribute("System.Xml", "2.0.50727.5420"), _
+     System.ComponentModel.DesignerCategory("code"), _
+     System.Diagnostics.DebuggerStepThrough(), _
+     System.Xml.Serialization.XmlType([Namespace]:="http://LorvoRia.com/")> _
+    Public Class Customer
+
+        Private customerIDField As Integer
+
+        Private firstNameField As String
+
+        Private lastNameField As String
+
+        Private titleField As String
+
+        Private companyField As String
+
+        Private address1Field As String
+
+        Private address2Field As String
+
+        Private cityField As String
+
+        Private stateField As String
+
+        Private zipField As String
+
+        Private countryField As String
+
+        Private phoneNumberField As String
+
+        Private faxNumberField As String
+
+        Private emailAddressField As String
+
+        Private termsNameField As String
+
+        Private accountNumberField As String
+
+        Private creditLimitField As Double
+
+        Private transactionsToQBField As TransToQB
+
+        '''<remarks/>
+        Public Property CustomerID() As Integer
+            Get
+                Return Me.customerIDField
+            End Get
+            Set(ByVal value As Integer)
+                Me.customerIDField = value
+            End Set
+        End Property
+
+        '''<remarks/>
+        Public Property FirstName() As String
+            Get
+                Return Me.firstNameField
+            End Get
+            Set(ByVal value As String)
+                Me.firstNameField = value
+            End Set
+        End Property
+
+        '''<remarks/>
+        Public Property LastName() As String
+            Get
+                Return Me.lastNameField
+            End Get
+            Set(ByVal value As String)
+                Me.lastNameField = value
+            End Set
+        End Property
+
+        '''<remarks/>
+        Public Property Title() As String
+            Get
+                Return Me.titleField
+            End Get
+            Set(ByVal value As String)
+                Me.titleField = value
+            End Set
+        End Property
+
+        '''<remarks/>
+        Public Property Company() As String
+            Get
+                Return Me.companyField
+            End Get
+            Set(ByVal value As String)
+                Me.companyField = value
+            End Set
+        End Property
+
+        '''<remarks/>
+        Public Property Address1() As String
+            Get
+                Return Me.address1Field
+            End Get
+            Set(ByVal value As String)
+                Me.address1Field = value
+            End Set
+        End Property
+
+        '''<remarks/>
+        Public Property Address2() As String
+            Get
+                Return Me.address2Field
+            End Get
+            Set(ByVal value As String)
+                Me.address2Field = value
+            End Set
+        End Property
+
+        '''<remarks/>
+        Public Property City() As String
+            Get
+                Return Me.cityField
+            End Get
+            Set(ByVal value As String)
+                Me.cityField = value
+            End Set
+        End Property
+
+        '''<remarks/>
+        Public Property State() As String
+            Get
+                Return Me.stateField
+            End Get
+            Set(ByVal value As String)
+                Me.stateField = value
+            End Set
+        End Property
+
+        '''<remarks/>
+        Public Property Zip() As String
+            Get
+                Return Me.zipField
+            End Get
+            Set(ByVal value As String)
+                Me.zipField = value
+            End Set
+        End Property
+
+        '''<remarks/>
+        Public Property Country() As String
+            Get
+                Return Me.countryField
+            End Get
+            Set(ByVal value As String)
+                Me.countryField = value
+            End Set
+        End Property
+
+        '''<remarks/>
+        Public Property PhoneNumber() As String
+            Get
+                Return Me.phoneNumberField
+            End Get
+            Set(ByVal value As String)
+                Me.phoneNumberField = value
+            End Set
+        End Property
+
+        '''<remarks/>
+        Public Property FaxNumber() As String
+            Get
+                Return Me.faxNumberField
+            End Get
+            Set(ByVal value As String)
+                Me.faxNumberField = value
+            End Set
+        End Property
+
+        '''<remarks/>
+        Public Property EmailAddress() As String
+            Get
+                Return Me.emailAddressField
+            End Get
+            Set(ByVal value As String)
+                Me.emailAddressField = value
+            End Set
+        End Property
+
+        '''<remarks/>
+        Public Property TermsName() As String
+            Get
+                Return Me.termsNameField
+            End Get
+            Set(ByVal value As String)
+                Me.termsNameField = value
+            End Set
+        End Property
+
+        '''<remarks/>
+        Public Property AccountNumber() As String
+            Get
+                Return Me.accountNumberField
+            End Get
+            Set(ByVal value As String)
+                Me.accountNumberField = value
+            End Set
+        End Property
+
+        '''<remarks/>
+        Public Property CreditLimit() As Double
+            Get
+                Return Me.creditLimitField
+            End Get
+            Set(ByVal value As Double)
+                Me.creditLimitField = value
+            End Set
+        End Property
+
+        '''<remarks/>
+        Public Property TransactionsToQB() As TransToQB
+            Get
+                Return Me.transactionsToQBField
+            End Get
+            Set(ByVal value As TransToQB)
+                Me.transactionsToQBField = value
             End Set
         End Property
     End Class
