@@ -252,7 +252,7 @@ Partial Public Class frmAccountingSetup
         ddrCredits.DataSource = _creditAccounts
 
         ' create a list of store IDs to add parameters
-        Dim stoIDs(lstSelected.Items.Count) As String
+        Dim stoIDs(lstSelected.Items.Count - 1) As String
         ' Store IDs are collected in list order. With no stores selected, the service call below
         ' gets "-1" instead of a list.
         Dim x As Integer = 0
@@ -306,7 +306,7 @@ Partial Public Class frmAccountingSetup
         ddrDebits.DataSource = _debitAccounts
 
         ' create a list of store IDs to add parameters
-        Dim stoIDs(lstSelected.Items.Count) As String
+        Dim stoIDs(lstSelected.Items.Count - 1) As String
         Dim x As Integer = 0
         For Each st As zennovan.obvilix.Store In lstSelected.Items
             stoIDs(x) = st.StoreID.ToString
@@ -550,7 +550,7 @@ Partial Public Class frmAccountingSetup
         AddStores()
     End Sub
 
-    Private Sub lstAvailable_MouseDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub lstAvailable_MouseDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lstAvailable.MouseDoubleClick
         AddStores()
     End Sub
 
@@ -594,11 +594,11 @@ Partial Public Class frmAccountingSetup
         Cursor = Cursors.Default
     End Sub
 
-    Private Sub btnRemoveStores_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnRemoveStores_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRemoveStores.Click
         RemoveStores()
     End Sub
 
-    Private Sub lstSelected_MouseDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub lstSelected_MouseDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lstSelected.MouseDoubleClick
         RemoveStores()
     End Sub
 
@@ -915,7 +915,7 @@ Partial Public Class frmAccountingSetup
         Dim error_count As Integer
         Dim errMessage As String
         Dim icon As MessageBoxIcon
-        Dim stoIDs(lstSelected.Items.Count) As String
+        Dim stoIDs(lstSelected.Items.Count - 1) As String
         For Each store As zennovan.obvilix.Store In lstSelected.Items
             stoIDs(i) = store.StoreID.ToString
             i += 1

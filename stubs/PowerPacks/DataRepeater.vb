@@ -54,7 +54,8 @@ Public Class DataRepeater
     End Property
 
     Private Sub AddItem(ByVal index As Integer, ByVal element As Object)
-        Dim item As New DataRepeaterItem With {.ItemIndex = index, .Size = ItemTemplate.Size,
+        ' Each row binds through a context of its own, whether or not it is shown yet.
+        Dim item As New DataRepeaterItem With {.ItemIndex = index, .Size = ItemTemplate.Size, .BindingContext = New BindingContext,
                                                .Location = New Drawing.Point(0, index * ItemTemplate.Height + AutoScrollPosition.Y)}
         For Each template As Control In ItemTemplate.Controls
             Dim copy As Control = DirectCast(Activator.CreateInstance(template.GetType), Control)
@@ -65,10 +66,10 @@ Public Class DataRepeater
                     p.SetValue(copy, p.GetValue(template))
                 End If
             Next
+            item.Controls.Add(copy)
             For Each b As Binding In template.DataBindings
                 copy.DataBindings.Add(b.PropertyName, element, b.BindingMemberInfo.BindingField)
             Next
-            item.Controls.Add(copy)
         Next
         Controls.Add(item)
         RaiseEvent ItemCloned(Me, New DataRepeaterItemEventArgs(item))
