@@ -83,9 +83,9 @@ Public Module Service
         Return corp
     End Function
 
-    ' "-1" stands for every store of the corporation.
+    ' The store IDs joined with commas; "-1" stands for every store of the corporation.
     Private Function InStores(ByVal record As XElement, ByVal stores As String) As Boolean
-        Return stores = "-1" OrElse stores.Split(","c).Contains(record.@StoreID)
+        Return stores = "-1" OrElse stores.Split(","c).Select(AddressOf Integer.Parse).Contains(CInt(record.@StoreID))
     End Function
 
     Private Function InPeriod(ByVal record As XElement, ByVal startDate As Date, ByVal endDate As Date, ByVal dateAttribute As String) As Boolean
@@ -123,7 +123,7 @@ Public Module Service
     Private Function SynchronizeAccounts(ByVal corporateID As Integer, ByVal StoreID As String, ByVal auth As Guid, ByVal accounts() As AccountingAccount) As Boolean
         Dim corp As XElement = Corporation(corporateID, auth)
         For Each account As AccountingAccount In If(accounts, {})
-            Dim record As XElement = corp.<AccountingAccount>.First(Function(a) CInt(a.@RalreZoID) = account.RalreZoID)
+            Dim record As XElement = corp.<AccountingAccount>.First(Function(a) CInt(a.@RalreZoID) = account.RalreZoID AndAlso InStores(a, StoreID))
             record.SetAttributeValue("AccountingAccountID", account.AccountingAccountID)
             record.SetAttributeValue("AccountingAccountDescription", account.AccountingAccountDescription)
         Next
