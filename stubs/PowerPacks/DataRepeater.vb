@@ -87,11 +87,13 @@ Public Class DataRepeater
         Dim target As EventHandlerList = DirectCast(events.GetValue(copy, Nothing), EventHandlerList)
         Dim t As Type = template.GetType
         While t IsNot GetType(Component)
-            For Each key As FieldInfo In t.GetFields(BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly)
-                If key.FieldType IsNot GetType(Object) OrElse source(key.GetValue(Nothing)) Is Nothing Then Continue For
+            For Each field As FieldInfo In t.GetFields(BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly)
+                If field.FieldType IsNot GetType(Object) Then Continue For
+                Dim key As Object = field.GetValue(Nothing)
+                If source(key) Is Nothing Then Continue For
                 ' Only the program's own handlers; those of the framework belong to the template.
-                For Each handler As [Delegate] In source(key.GetValue(Nothing)).GetInvocationList
-                    If handler.Method.Module.Assembly IsNot GetType(Control).Assembly Then target.AddHandler(key.GetValue(Nothing), handler)
+                For Each handler As [Delegate] In source(key).GetInvocationList
+                    If handler.Method.Module.Assembly IsNot GetType(Control).Assembly Then target.AddHandler(key, handler)
                 Next
             Next
             t = t.BaseType
