@@ -66,7 +66,7 @@ Public Class CompanyFileTests
         Assert.True(_qb.AddCreditMemo(listID, refund, CorporateID, WebKey))
 
         Dim item As String = Texts("//ItemNonInventoryRet[FullName='Clothing - Item']/ListID").Single()
-        Assert.Equal({"1,234.50"}, Texts("//InvoiceRet[RefNumber='9001']/InvoiceLineAdd/Amount"))
+        Assert.Equal({"1234.50"}, Texts("//InvoiceRet[RefNumber='9001']/InvoiceLineAdd/Amount"))
         Assert.Equal({item}, Texts("//InvoiceRet[RefNumber='9001']/InvoiceLineAdd/ItemRef/ListID"))
         Assert.Equal({listID}, Texts("//InvoiceRet[RefNumber='9001']/CustomerRef/ListID"))
         Assert.Equal({"2026-12-01"}, Texts("//InvoiceRet[RefNumber='9001']/TxnDate"))
@@ -78,12 +78,16 @@ Public Class CompanyFileTests
 
     <Fact>
     Public Sub AddItemReferencesFindsOrAddsTheItemNamedAfterTheLastPartOfTheAccount()
-        Dim listID As String = _qb.AddItemReferences("", "Income:Retail:Accessories", CorporateID, WebKey)
+        Dim listID As String = _qb.AddItemReferences("", "Sales:Accessories", CorporateID, WebKey)
 
-        Assert.Equal(listID, _qb.AddItemReferences("", "Income:Retail:Accessories", CorporateID, WebKey))
+        Assert.Equal(listID, _qb.AddItemReferences("", "Sales:Accessories", CorporateID, WebKey))
         Assert.Equal({listID}, Texts("//ItemNonInventoryRet[FullName='Accessories - Item']/ListID"))
-        Assert.Equal({"Income:Retail:Accessories"}, Texts("//ItemNonInventoryRet/SalesOrPurchase/AccountRef/FullName"))
+        Assert.Equal({"Sales:Accessories"}, Texts("//ItemNonInventoryRet/SalesOrPurchase/AccountRef/FullName"))
         Assert.Equal({"Non"}, Texts("//ItemNonInventoryRet/SalesTaxCodeRef/FullName"))
+
+        ' The file refuses an item for an account that it lacks, and no ListID comes back.
+        Assert.Equal("", _qb.AddItemReferences("", "Income:Retail:Gone", CorporateID, WebKey))
+        Assert.Empty(Texts("//ItemNonInventoryRet[FullName='Gone - Item']"))
     End Sub
 
     <Fact>
@@ -101,17 +105,29 @@ Public Class CompanyFileTests
     End Sub
 
     <Fact>
-    Public Sub ARefusedTicketEndsTheSessionAndOpensANewOne()
+    Public Sub ARefusedTicketIsRenewedAndTheRequestSentAgainWhileOtherErrorsArePassedOn()
         Dim request As String = "<?xml version=""1.0"" ?><QBXML><QBXMLMsgsRq onError=""stopOnError""><AccountQueryRq requestID=""1""><AccountType>Income</AccountType></AccountQueryRq></QBXMLMsgsRq></QBXML>"
         Dim reply As String = "untouched"
         utility.g_RP.CloseConnection()
 
         utility.DoRequest(request, reply)
-        Assert.Equal("untouched", reply)
+        Assert.Contains("Sales:Clothing", reply)
         Assert.True(utility.CheckTicket())
 
-        utility.DoRequest(request, reply)
-        Assert.Contains("Sales:Clothing", reply)
+        reply = "untouched"
+        Assert.ThrowsAny(Of Exception)(Sub() utility.DoRequest("<QBXML><QBXMLMsgsRq>", reply))
+        Assert.Equal("untouched", reply)
+    End Sub
+
+    <Fact>
+    Public Sub ASessionThatFailsToStartIsStartedAgainOnTheNextCall()
+        Dim missing As String = IO.Path.Combine(Folder, "missing.qbw")
+        utility.EndQBSession()
+
+        Assert.ThrowsAny(Of Exception)(Sub() utility.StartQBSession(missing))
+        Assert.ThrowsAny(Of Exception)(Sub() utility.StartQBSession(missing))
+        utility.StartQBSession(utility.g_application.QuickBooksFilePath)
+        Assert.True(utility.CheckTicket())
     End Sub
 
 End Class

@@ -6,6 +6,15 @@ Imports zennovan.obvilix
 ''' <summary>The library's calls to the web service that the window does not make.</summary>
 Public Class ServiceTests
 
+    ' A fresh settings file for the corporation, with a session on a fresh company file.
+    Private Shared Function Connected() As qb
+        Dim app As application = Fresh()
+        app.CorporateID = CStr(CorporateID)
+        app.WebKey = WebKey
+        utility.StartQBSession(app.QuickBooksFilePath)
+        Return New qb(app)
+    End Function
+
     <Fact>
     Public Sub ARefusedCallIsMailedToSupportThroughTheService()
         Fresh()
@@ -37,11 +46,7 @@ Public Class ServiceTests
 
     <Fact>
     Public Sub CustomerTransactionsArePostedOnceOverRepeatedImports()
-        Dim app As application = Fresh()
-        app.CorporateID = CStr(CorporateID)
-        app.WebKey = WebKey
-        utility.StartQBSession(app.QuickBooksFilePath)
-        Dim qb As New qb(app)
+        Dim qb As qb = Connected()
 
         qb.ImportCustomerTransactions(qb, "-1", Date.Now)
         qb.ImportCustomerTransactions(qb, "-1", Date.Now)
@@ -52,6 +57,15 @@ Public Class ServiceTests
         Assert.Equal(1, file.SelectNodes("//CreditMemoRet").Count)
         Assert.Equal("45.00", file.SelectSingleNode("//InvoiceRet[RefNumber='5001']/InvoiceLineAdd/Amount").InnerText)
         Assert.Equal("Footwear - Item", file.SelectSingleNode("//ItemNonInventoryRet[ListID=//InvoiceRet[RefNumber='5004']/InvoiceLineAdd/ItemRef/ListID]/FullName").InnerText)
+    End Sub
+
+    <Fact>
+    Public Sub APeriodWithoutSalesPostsNoJournalEntry()
+        Dim qb As qb = Connected()
+
+        qb.ImportQBDebitsCredits(qb, "-1", New Date(2026, 1, 1))
+
+        Assert.Equal(0, CompanyFile().SelectNodes("//JournalEntryRet").Count)
     End Sub
 
 End Class

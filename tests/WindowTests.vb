@@ -192,12 +192,18 @@ Public Class WindowTests
 
         Assert.Equal("Premier", utility.g_application.AccountingSoftware)
         Assert.Equal("Monthly", New application().SynchFrequency)
+        Find(Of ComboBox)("cboAccountingSoftware").SelectedIndex = 0
+        Assert.Equal("Desktop", utility.g_application.AccountingSoftware)
     End Sub
 
     <Fact>
     Public Sub ChoosingTheCompanyFileOpensTheSessionAndFillsTheAccountLists()
         Fresh()
         MapOnly()
+        ' An inactive account is not offered.
+        Dim file As XmlDocument = CompanyFile()
+        file.DocumentElement.InnerXml &= "<AccountRet><ListID>8000000B-1</ListID><FullName>Sales:Old</FullName><IsActive>false</IsActive><AccountType>Income</AccountType><AccountNumber>4090</AccountNumber></AccountRet>"
+        file.Save(utility.g_application.QuickBooksFilePath)
         Open()
         Login()
         OpenChartOfAccounts()

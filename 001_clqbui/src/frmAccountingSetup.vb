@@ -31,6 +31,7 @@ Partial Public Class frmAccountingSetup
     Private _creditAccounts As zennovan.obvilix.AccountingAccount()
     Private _debitAccounts As zennovan.obvilix.AccountingAccount()
     Private _qbAccounts As QBAccounts
+    Private _qbCreditAccounts As QBAccounts
     Private _dataFilesPath As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData)
     Private _loading As Boolean
     Private _redrawing As Boolean = False
@@ -45,7 +46,7 @@ Partial Public Class frmAccountingSetup
 
         Public Sub New(ByVal node As Xml.XmlNode)
             ' Only active accounts get a number and name. For an inactive one both fields stay
-            ' Nothing, but the node is still added by QBAccounts.
+            ' Nothing, and QBAccounts leaves it out.
             If Convert.ToBoolean(node.SelectSingleNode("IsActive").FirstChild.Value) Then
                 _accountNumber = node.SelectSingleNode("AccountNumber").FirstChild.Value
                 _accountName = node.SelectSingleNode("FullName").FirstChild.Value
@@ -119,7 +120,7 @@ Partial Public Class frmAccountingSetup
             Dim account As QBAccount
             For Each node As Xml.XmlNode In nodes
                 account = New QBAccount(node)
-                _qbAccounts.Add(account)
+                If account.AccountName IsNot Nothing Then _qbAccounts.Add(account)
             Next
         End Sub
 
@@ -273,10 +274,9 @@ Partial Public Class frmAccountingSetup
 
         ' create the accounts collection object
         nodes = qbData.SelectSingleNode("QBXML").SelectSingleNode("QBXMLMsgsRs").SelectSingleNode("AccountQueryRs").SelectNodes("AccountRet")
-        ' Shared with LoadDebits, which replaces it. BindDRCombo copies whichever list is current
-        ' when a repeater clones a row, so this must be set before the DataSource assignment
-        ' below.
-        _qbAccounts = New QBAccounts(nodes)
+        ' Kept apart from the debits' list. BindDRCombo copies it when the repeater clones a row,
+        ' so this must be set before the DataSource assignment below.
+        _qbCreditAccounts = New QBAccounts(nodes)
 
         ' bind the data to the controls
         ddrCredits.ItemTemplate.Controls(txtCreditCode.Name).DataBindings.Add("Text", _creditAccounts, "code")
@@ -537,9 +537,7 @@ Partial Public Class frmAccountingSetup
     Private Sub cboAccountingSoftware_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboAccountingSoftware.SelectedIndexChanged
         Cursor = Cursors.WaitCursor
 
-        ' The first entry is never written back. Selecting it leaves the saved AccountingSoftware
-        ' unchanged.
-        If Not _loading And cboAccountingSoftware.SelectedIndex <> 0 Then
+        If Not _loading And cboAccountingSoftware.SelectedIndex <> -1 Then
             zennovan.utility.g_application.AccountingSoftware = cboAccountingSoftware.SelectedValue
         End If
 
@@ -776,21 +774,21 @@ Partial Public Class frmAccountingSetup
 
     Private Sub ddrCredits_ItemCloned(ByVal sender As Object, ByVal e As Microsoft.VisualBasic.PowerPacks.DataRepeaterItemEventArgs) Handles ddrCredits.ItemCloned
         Dim ctrl As ComboBox = DirectCast(e.DataRepeaterItem.Controls(cboQBIncome.Name), ComboBox)
-        BindDRCombo(ctrl)
+        BindDRCombo(ctrl, _qbCreditAccounts)
     End Sub
 
     Private Sub ddrDebits_ItemCloned(ByVal sender As Object, ByVal e As Microsoft.VisualBasic.PowerPacks.DataRepeaterItemEventArgs) Handles ddrDebits.ItemCloned
         Dim ctrl As ComboBox = DirectCast(e.DataRepeaterItem.Controls(cboQBOtherAssets.Name), ComboBox)
-        BindDRCombo(ctrl)
+        BindDRCombo(ctrl, _qbAccounts)
     End Sub
 
-    Private Sub BindDRCombo(ByVal ctrl As ComboBox)
-        If _qbAccounts IsNot Nothing AndAlso _qbAccounts.Count > 0 Then
+    Private Sub BindDRCombo(ByVal ctrl As ComboBox, ByVal qbAccounts As QBAccounts)
+        If qbAccounts IsNot Nothing AndAlso qbAccounts.Count > 0 Then
             ctrl.DisplayMember = "Display"
             ctrl.ValueMember = "AccountNumber"
             Dim qb As List(Of QBAccount) = New List(Of QBAccount)
             Dim acct As QBAccount
-            For Each acct In _qbAccounts.Items
+            For Each acct In qbAccounts.Items
                 qb.Add(acct)
             Next
             ' Each cloned row gets its own copy of the list. Combos bound to one shared list would
@@ -957,8 +955,8 @@ Partial Public Class frmAccountingSetup
     ''' <summary>
     ''' Opens a session on the chosen file and enables Synchronize Now only if that succeeds. On an
     ''' "Integrated Application" error it asks the user to open the file and grant access, then
-    ''' retries once. Cancelling either prompt closes the form. Any other exception is swallowed and
-    ''' the button keeps its state.
+    ''' retries once. Cancelling either prompt closes the form. Any other exception is passed on to
+    ''' the caller.
     ''' </summary>
     Public Sub VerifyIntegration(Optional ByVal v_interactive As Boolean = True)
         Try
@@ -976,6 +974,7 @@ Partial Public Class frmAccountingSetup
                                   "When prompted, please select the option: 'Always allow access to the company file even it QuickBooks is not running'.", _
                                   MsgBoxStyle.OkCancel Or MsgBoxStyle.Information, "RalreZo Sync Manager") = MsgBoxResult.Ok Then
                             zennovan.utility.StartQBSession(zennovan.utility.g_application.QuickBooksFilePath)
+                            btnSynchronizenow.Enabled = True
                         Else
                             MsgBox("You have not completed the setup.  The application will now end.", MsgBoxStyle.Critical, "RalreZo Sync Manager")
                             Me.Close()
@@ -987,6 +986,8 @@ Partial Public Class frmAccountingSetup
                     End If
 
                 End If
+            Else
+                Throw
             End If
         End Try
 

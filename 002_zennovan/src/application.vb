@@ -89,9 +89,8 @@ Partial Public Class application
 
     Public ReadOnly Property SalesTaxAccountName As String
         Get
-            If _salestaxaccount <> "" Then
-                ' Requires a "|" in the value. Without one, Split returns a single element and
-                ' index 1 is out of range.
+            If InStr(_salestaxaccount, "|") > 0 Then
+                ' A value without a "|" has no name part, and gives "".
                 Return _salestaxaccount.Split("|")(1).Trim(" ")
             Else
                 Return ""
@@ -271,86 +270,90 @@ Partial Public Class application
 
         End Try
 
-        v_xmlwriter.WriteStartDocument()
-        v_xmlwriter.WriteStartElement("ConfigurationSection")
+        Try
+            v_xmlwriter.WriteStartDocument()
+            v_xmlwriter.WriteStartElement("ConfigurationSection")
 
-        'Corporate ID
-        v_xmlwriter.WriteStartElement("CorporateID")
-        If _corporateID IsNot Nothing Then
-            v_xmlwriter.WriteString(_corporateID.ToString)
-        Else
-            ' A missing corporate ID is stored as "0".
-            v_xmlwriter.WriteString("0")
-        End If
-        v_xmlwriter.WriteEndElement()
-
-        'Web Key
-        v_xmlwriter.WriteStartElement("WebKey")
-        v_xmlwriter.WriteString(_webkey.ToString)
-        v_xmlwriter.WriteEndElement()
-
-        'SalesTaxAcount
-        v_xmlwriter.WriteStartElement("SalesTaxAccount")
-        If _salestaxaccount IsNot Nothing Then
-            v_xmlwriter.WriteString(_salestaxaccount.ToString)
-        Else
-            v_xmlwriter.WriteString("")
-        End If
-        v_xmlwriter.WriteEndElement()
-
-        'Stores
-        v_xmlwriter.WriteStartElement("Stores")
-        If _stores IsNot Nothing Then
-            If _stores.Count > 0 Then
-                For Each s As zennovan.obvilix.Store In _stores
-                    v_xmlwriter.WriteStartElement("Store")
-                    v_xmlwriter.WriteStartElement("StoreID")
-                    v_xmlwriter.WriteString(s.StoreID.ToString)
-                    v_xmlwriter.WriteEndElement()
-                    v_xmlwriter.WriteStartElement("StoreName")
-                    v_xmlwriter.WriteString(s.StoreName.ToString)
-                    v_xmlwriter.WriteEndElement()
-                    v_xmlwriter.WriteEndElement()
-                Next
+            'Corporate ID
+            v_xmlwriter.WriteStartElement("CorporateID")
+            If _corporateID IsNot Nothing Then
+                v_xmlwriter.WriteString(_corporateID.ToString)
             Else
-                ' -1 is the same no-stores value that GetStores returns.
+                ' A missing corporate ID is stored as "0".
+                v_xmlwriter.WriteString("0")
+            End If
+            v_xmlwriter.WriteEndElement()
+
+            'Web Key
+            v_xmlwriter.WriteStartElement("WebKey")
+            v_xmlwriter.WriteString(_webkey.ToString)
+            v_xmlwriter.WriteEndElement()
+
+            'SalesTaxAcount
+            v_xmlwriter.WriteStartElement("SalesTaxAccount")
+            If _salestaxaccount IsNot Nothing Then
+                v_xmlwriter.WriteString(_salestaxaccount.ToString)
+            Else
+                v_xmlwriter.WriteString("")
+            End If
+            v_xmlwriter.WriteEndElement()
+
+            'Stores
+            v_xmlwriter.WriteStartElement("Stores")
+            If _stores IsNot Nothing Then
+                If _stores.Count > 0 Then
+                    For Each s As zennovan.obvilix.Store In _stores
+                        v_xmlwriter.WriteStartElement("Store")
+                        v_xmlwriter.WriteStartElement("StoreID")
+                        v_xmlwriter.WriteString(s.StoreID.ToString)
+                        v_xmlwriter.WriteEndElement()
+                        v_xmlwriter.WriteStartElement("StoreName")
+                        v_xmlwriter.WriteString(s.StoreName.ToString)
+                        v_xmlwriter.WriteEndElement()
+                        v_xmlwriter.WriteEndElement()
+                    Next
+                Else
+                    ' -1 is the same no-stores value that GetStores returns.
+                    v_xmlwriter.WriteStartElement("Store")
+                    v_xmlwriter.WriteString(Convert.ToString(-1))
+                    v_xmlwriter.WriteEndElement()
+                End If
+            Else
                 v_xmlwriter.WriteStartElement("Store")
                 v_xmlwriter.WriteString(Convert.ToString(-1))
                 v_xmlwriter.WriteEndElement()
             End If
-        Else
-            v_xmlwriter.WriteStartElement("Store")
-            v_xmlwriter.WriteString(Convert.ToString(-1))
             v_xmlwriter.WriteEndElement()
-        End If
-        v_xmlwriter.WriteEndElement()
 
-        'Synchronization Frequency
-        v_xmlwriter.WriteStartElement("SynchFrequency")
-        v_xmlwriter.WriteString(_synchfrequency)
-        v_xmlwriter.WriteEndElement()
-
-        'Run Date
-        If _rundate > Date.MinValue Then
-            ' A date of MinValue means never run, so the element is left out.
-            v_xmlwriter.WriteStartElement("LastRunDate")
-            ' Written in the current culture's date format.
-            v_xmlwriter.WriteString(_rundate.ToString)
+            'Synchronization Frequency
+            v_xmlwriter.WriteStartElement("SynchFrequency")
+            v_xmlwriter.WriteString(_synchfrequency)
             v_xmlwriter.WriteEndElement()
-        End If
 
-        'QuickBooksFilename
-        If _quickbooksfilename <> Nothing Then
-            ' Skipped when the path is Nothing or empty. The element holds the full path despite
-            ' its name.
-            v_xmlwriter.WriteStartElement("QuickBooksFileName")
-            v_xmlwriter.WriteString(_quickbooksfilename)
+            'Run Date
+            If _rundate > Date.MinValue Then
+                ' A date of MinValue means never run, so the element is left out.
+                v_xmlwriter.WriteStartElement("LastRunDate")
+                ' Written in the current culture's date format.
+                v_xmlwriter.WriteString(_rundate.ToString)
+                v_xmlwriter.WriteEndElement()
+            End If
+
+            'QuickBooksFilename
+            If _quickbooksfilename <> Nothing Then
+                ' Skipped when the path is Nothing or empty. The element holds the full path despite
+                ' its name.
+                v_xmlwriter.WriteStartElement("QuickBooksFileName")
+                v_xmlwriter.WriteString(_quickbooksfilename)
+                v_xmlwriter.WriteEndElement()
+            End If
+
             v_xmlwriter.WriteEndElement()
-        End If
-
-        v_xmlwriter.WriteEndElement()
-        v_xmlwriter.WriteEndDocument()
-        v_xmlwriter.Close()
+            v_xmlwriter.WriteEndDocument()
+        Finally
+            ' Closed even when a write step fails, so the file is not left open.
+            v_xmlwriter.Close()
+        End Try
 
     End Sub
 

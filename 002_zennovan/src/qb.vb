@@ -123,7 +123,8 @@ Public Class qb
             xmlResultDoc.LoadXml(xmlResults)
 
             nodeResults = xmlResultDoc.SelectSingleNode("/QBXML/QBXMLMsgsRs/ItemNonInventoryAddRs/ItemNonInventoryRet")
-            itemListID = nodeResults.SelectSingleNode("ListID").InnerText
+            ' A refused add returns no item, and the ListID stays empty.
+            If Not nodeResults Is Nothing Then itemListID = nodeResults.SelectSingleNode("ListID").InnerText
         End If
         Return itemListID
     End Function
@@ -222,10 +223,10 @@ Public Class qb
             req.AddAggregateTagOnly("ItemRef")
             req.AddElement("ListID", itemListID)
             req.AddEndAggregate("ItemRef")
-            req.AddElement("Desc", String.Format("Customer Account Purchase. Transaction Number {0} on {1:MM/dd/yyyy}", tran.TransactionNumber, tran.TransactionDate.ToString))
+            req.AddElement("Desc", String.Format("Customer Account Purchase. Transaction Number {0} on {1:MM/dd/yyyy}", tran.TransactionNumber, tran.TransactionDate))
             req.AddElement("Quantity", 1)
-            ' N2 adds group separators, e.g. 1234.5 becomes "1,234.50".
-            req.AddElement("Amount", String.Format("{0:N2}", tran.Amount))
+            ' No group separators, e.g. 1234.5 becomes "1234.50".
+            req.AddElement("Amount", String.Format("{0:#.00}", tran.Amount))
             req.AddEndAggregate("InvoiceLineAdd")
             req.AddEndAggregate("InvoiceAdd")
             req.AddEndAggregate("InvoiceAddRq")
@@ -235,7 +236,7 @@ Public Class qb
             DoRequest(xmlResults, response)
             xmlResultDoc.LoadXml(response)
             nodeResults = xmlResultDoc.SelectSingleNode("/QBXML/QBXMLMsgsRs/InvoiceAddRs/InvoiceRet")
-            nodeRefNumber = nodeResults.SelectSingleNode("RefNumber")
+            If Not nodeResults Is Nothing Then nodeRefNumber = nodeResults.SelectSingleNode("RefNumber")
         End If
     End Function
 
@@ -333,7 +334,7 @@ Public Class qb
             DoRequest(xmlResults, response)
             xmlResultDoc.LoadXml(response)
             nodeResults = xmlResultDoc.SelectSingleNode("/QBXML/QBXMLMsgsRs/CreditMemoAddRs/CreditMemoRet")
-            nodeRefNumber = nodeResults.SelectSingleNode("RefNumber")
+            If Not nodeResults Is Nothing Then nodeRefNumber = nodeResults.SelectSingleNode("RefNumber")
         End If
 
     End Function
@@ -424,7 +425,7 @@ Public Class qb
             xmlResultDoc.LoadXml(response)
 
             nodeResults = xmlResultDoc.SelectSingleNode("/QBXML/QBXMLMsgsRs/ReceivePaymentAddRs/ReceivePaymentRet")
-            nodeRefNumber = nodeResults.SelectSingleNode("RefNumber")
+            If Not nodeResults Is Nothing Then nodeRefNumber = nodeResults.SelectSingleNode("RefNumber")
         End If
 
     End Function
@@ -551,6 +552,8 @@ Public Class qb
             DoRequest(xmlResults, response)
             xmlResultDoc.LoadXml(response)
             nodeResults = xmlResultDoc.SelectSingleNode("/QBXML/QBXMLMsgsRs/CustomerAddRs/CustomerRet")
+            ' A refused add returns no customer, and an empty ListID.
+            If nodeResults Is Nothing Then Return String.Empty
             Return nodeResults.SelectSingleNode("ListID").InnerText
         End If
     End Function
@@ -673,7 +676,8 @@ Public Class qb
         xmlResults = req.GetXML
         DoRequest(xmlResults, response)
         xmlResultDoc.LoadXml(response)
-        nodeResults = xmlResultDoc.SelectSingleNode("/QBXML/QBXMLMsgsRs/JournalEntryAddRs/JournalEntryAddRet")
+        nodeResults = xmlResultDoc.SelectSingleNode("/QBXML/QBXMLMsgsRs/JournalEntryAddRs/JournalEntryRet")
+        Return Not nodeResults Is Nothing
     End Function
     ''' <summary>
     ''' Returns the raw reply document for accounts of the given type.
@@ -719,6 +723,10 @@ Public Class qb
         Dim accounting As obvilix.Accounting = New obvilix.Accounting
         ' The period runs from the last run date through endDate.
         Dim synchTransactions As obvilix.SynchAccounts = accounting.GetAccountingPayments(g_application.CorporateID, stores, g_application.WebKey, g_application.LastRunDate, endDate)
+        ' A Nothing reply means there is nothing to post for this period.
+        If synchTransactions Is Nothing Then
+            Return
+        End If
         For Each accountingPayment As obvilix.AccountingPayment In synchTransactions.SynchedPayments.AccountingPayments1
             accountingPayments.Add(accountingPayment)
         Next
@@ -750,15 +758,15 @@ Public Class qb
         Dim customerListID As String
         For Each customer As obvilix.Customer In customers.List
             customerListID = qb.AddCustomer(customer, g_application.CorporateID, g_application.WebKey)
-            ' Return ends the whole import, so the remaining customers are not processed in this
-            ' run.
+            ' A customer that could not be found or added is skipped, and the import goes on with
+            ' the next one.
             If customerListID = String.Empty Then
-                Return
+                Continue For
             End If
             Dim transactions As obvilix.TransToQB = customer.TransactionsToQB
-            ' This also ends the whole import, not just the current customer.
+            ' So is a customer with no transactions.
             If transactions Is Nothing Then
-                Return
+                Continue For
             End If
             For Each tran As obvilix.TranToQB In transactions.List
                 Select Case tran.TransactionType

@@ -27,8 +27,14 @@ Public Module utility
             'start 
             If g_RP Is Nothing Then
                 g_RP = New RequestProcessor
-                g_RP.OpenConnection(m_AppID, m_AppName)
-                _ticket = g_RP.BeginSession(_companyfilename, CType(m_Mode, QBFileMode))
+                Try
+                    g_RP.OpenConnection(m_AppID, m_AppName)
+                    _ticket = g_RP.BeginSession(_companyfilename, CType(m_Mode, QBFileMode))
+                Catch
+                    ' A failed start leaves no processor behind, so the next call starts again.
+                    g_RP = Nothing
+                    Throw
+                End Try
 
 
             End If
@@ -46,8 +52,11 @@ Public Module utility
             t = _ticket
             _ticket = ""
             If t <> "" Then
-                g_RP.EndSession(t)
-                g_RP.CloseConnection()
+                Try
+                    g_RP.EndSession(t)
+                Finally
+                    g_RP.CloseConnection()
+                End Try
             End If
 
         Catch ex As Exception
@@ -71,10 +80,10 @@ Public Module utility
                     Threading.Thread.Sleep(100)
                 Else
                     StartQBSession(g_application.QuickBooksFilePath)
-                    ' The deadline is renewed after each start attempt, so the loop keeps waiting
-                    ' and retrying while the ticket stays empty.
+                    ' The deadline is renewed after each start attempt, but a start that leaves the
+                    ' ticket empty ends the wait.
                     BusyTime = DateAdd(DateInterval.Second, 30, Date.Now)
-                    If DateDiff(DateInterval.Second, Date.Now, BusyTime) > 0 Then
+                    If _ticket <> "" Then
                         Threading.Thread.Sleep(100)
                     Else
                         Throw New Exception("QuickBooks Session Could not be started")
@@ -86,12 +95,16 @@ Public Module utility
 
             v_responsexml = g_RP.ProcessRequest(_ticket, v_requestxml)
         Catch ex As Exception
-            ' Only an invalid-ticket error reopens the session. The request is not resent, and
-            ' v_responsexml is left as it was for every exception.
+            ' Only an invalid-ticket error reopens the session, and the request is sent again on
+            ' it. Any other error is logged and passed on.
             If ex.Message = "The ticket parameter is invalid." Then
                 EndQBSession()
                 g_application.LogError(ex)
                 StartQBSession(g_application.QuickBooksFilePath)
+                v_responsexml = g_RP.ProcessRequest(_ticket, v_requestxml)
+            Else
+                g_application.LogError(ex)
+                Throw
             End If
 
         End Try

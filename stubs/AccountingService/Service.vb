@@ -131,10 +131,12 @@ Public Module Service
         Return True
     End Function
 
-    ' The period's total of each mapped department and tender, and the period's sales tax.
+    ' The period's total of each mapped department and tender, and the period's sales tax; Nothing
+    ' when the period has no sales.
     Private Function GetAccountingPayments(ByVal CorporateID As Integer, ByVal storeID As String, ByVal auth As Guid, ByVal startDate As Date, ByVal endDate As Date) As SynchAccounts
         Dim corp As XElement = Corporation(CorporateID, auth)
         Dim sales = corp.<Sale>.Where(Function(s) InStores(s, storeID) AndAlso InPeriod(s, startDate, endDate, "Date")).ToList()
+        If sales.Count = 0 Then Return Nothing
         Dim payments = From a In corp.<AccountingAccount> Where a.@AccountingAccountID IsNot Nothing
                        Select New AccountingPayment With {.AccountingAccountID = a.@AccountingAccountID, .AccountingFullName = a.@AccountingAccountDescription,
                                                           .AccountType = If(a.@IncomeType = IncomeType.IncomeTypeIncome.ToString, IncomeType.SalesItem, IncomeType.Payment),

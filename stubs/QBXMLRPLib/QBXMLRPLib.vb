@@ -1,7 +1,7 @@
 ' Stand-in for the company file's qbXML request processor (the QBXMLRPLib COM library), which
 ' can't be had here. It holds just the members that utility.vb calls. The company file is an XML
 ' file of list and transaction records (XxxRet elements under one root); queries read it and adds
-' write it back.
+' write it back. An add that refers to a record that the file lacks is refused.
 
 Public Enum QBFileMode
     qbFileOpenSingleUser = 0
@@ -60,7 +60,7 @@ Public Class RequestProcessor
                         found += 1
                     End If
                 Next
-            ElseIf rq.Name.EndsWith("AddRq") Then
+            ElseIf rq.Name.EndsWith("AddRq") AndAlso References(companyFile, rq) Then
                 Dim kind As String = rq.Name.Substring(0, rq.Name.Length - "AddRq".Length)
                 Dim record As XmlElement = companyFile.CreateElement(kind & "Ret")
                 Dim add As XmlElement = rq(kind & "Add")
@@ -76,9 +76,10 @@ Public Class RequestProcessor
                 rs.AppendChild(reply.ImportNode(record, True))
                 found = 1
             End If
-            rs.SetAttribute("statusCode", If(found > 0, "0", "1"))
-            rs.SetAttribute("statusSeverity", "Info")
-            rs.SetAttribute("statusMessage", If(found > 0, "Status OK", "A query request did not find a matching object."))
+            Dim refused As Boolean = found = 0 AndAlso rq.Name.EndsWith("AddRq")
+            rs.SetAttribute("statusCode", If(found > 0, "0", If(refused, "3140", "1")))
+            rs.SetAttribute("statusSeverity", If(refused, "Error", "Info"))
+            rs.SetAttribute("statusMessage", If(found > 0, "Status OK", If(refused, "There is an invalid reference in the add request.", "A query request did not find a matching object.")))
             reply.DocumentElement.FirstChild.AppendChild(rs)
         Next
         Return reply.OuterXml
@@ -88,6 +89,15 @@ Public Class RequestProcessor
     Private Shared Function Matches(ByVal record As XmlElement, ByVal query As XmlElement) As Boolean
         For Each filter As XmlElement In query.ChildNodes
             If record(filter.Name) Is Nothing OrElse record(filter.Name).InnerText <> filter.InnerText Then Return False
+        Next
+        Return True
+    End Function
+
+    ' Every ...Ref of an add must name a record of the file, by its ListID or its FullName.
+    Private Shared Function References(ByVal companyFile As XmlDocument, ByVal rq As XmlElement) As Boolean
+        For Each ref As XmlElement In rq.SelectNodes(".//*[substring(name(), string-length(name()) - 2) = 'Ref']")
+            Dim key As XmlElement = If(ref("ListID"), ref("FullName"))
+            If key Is Nothing OrElse Not companyFile.DocumentElement.ChildNodes.OfType(Of XmlElement).Any(Function(r) r(key.Name) IsNot Nothing AndAlso r(key.Name).InnerText = key.InnerText) Then Return False
         Next
         Return True
     End Function
