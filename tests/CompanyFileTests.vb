@@ -8,11 +8,7 @@ Public Class CompanyFileTests
     Private ReadOnly _qb As qb
 
     Public Sub New()
-        Dim app As application = Fresh()
-        app.CorporateID = CStr(CorporateID)
-        app.WebKey = WebKey
-        utility.StartQBSession(app.QuickBooksFilePath)
-        _qb = New qb(app)
+        _qb = Connected()
     End Sub
 
     Private Shared Function Texts(ByVal xpath As String) As String()

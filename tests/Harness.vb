@@ -33,6 +33,15 @@ Public Module Harness
         Return zennovan.utility.g_application
     End Function
 
+    ''' <summary>A fresh settings file for the corporation, with a session on a fresh company file.</summary>
+    Public Function Connected() As zennovan.qb
+        Dim app As zennovan.application = Fresh()
+        app.CorporateID = CStr(CorporateID)
+        app.WebKey = WebKey
+        zennovan.utility.StartQBSession(app.QuickBooksFilePath)
+        Return New zennovan.qb(app)
+    End Function
+
     Public Function Outbox() As String
         Dim mail As String = Path.Combine(Folder, "outbox.txt")
         Return If(File.Exists(mail), File.ReadAllText(mail), "")

@@ -6,15 +6,6 @@ Imports zennovan.obvilix
 ''' <summary>The library's calls to the web service that the window does not make.</summary>
 Public Class ServiceTests
 
-    ' A fresh settings file for the corporation, with a session on a fresh company file.
-    Private Shared Function Connected() As qb
-        Dim app As application = Fresh()
-        app.CorporateID = CStr(CorporateID)
-        app.WebKey = WebKey
-        utility.StartQBSession(app.QuickBooksFilePath)
-        Return New qb(app)
-    End Function
-
     <Fact>
     Public Sub ARefusedCallIsMailedToSupportThroughTheService()
         Fresh()

@@ -80,9 +80,7 @@ Public Module utility
                     Threading.Thread.Sleep(100)
                 Else
                     StartQBSession(g_application.QuickBooksFilePath)
-                    ' The deadline is renewed after each start attempt, but a start that leaves the
-                    ' ticket empty ends the wait.
-                    BusyTime = DateAdd(DateInterval.Second, 30, Date.Now)
+                    ' A start that leaves the ticket empty ends the wait.
                     If _ticket <> "" Then
                         Threading.Thread.Sleep(100)
                     Else
