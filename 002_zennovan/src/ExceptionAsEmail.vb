@@ -45,12 +45,12 @@ Public Class ExceptionAsEmail
         ' The fault detail must hold ExceptionDetails with ExceptionTarget and ExceptionMessage
         ' children. A missing child is Nothing and InnerText then throws.
         Dim requestResponseType As String = ex.Detail("ExceptionDetails")("ExceptionTarget").InnerText
-        Dim exceptonMessage As String = ex.Detail("ExceptionDetails")("ExceptionMessage").InnerText
+        Dim exceptionMessage As String = ex.Detail("ExceptionDetails")("ExceptionMessage").InnerText
 
         messageBuilder.Append(String.Format("CashierLive Web Service produced an error while executing {0} request.", requestResponseType))
         messageBuilder.AppendLine()
         messageBuilder.AppendLine()
-        messageBuilder.Append(String.Format("CashierLive Web Service returned following error: {0}.", exceptonMessage))
+        messageBuilder.Append(String.Format("CashierLive Web Service returned following error: {0}.", exceptionMessage))
         messageBuilder.AppendLine()
         messageBuilder.AppendLine()
 

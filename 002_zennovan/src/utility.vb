@@ -14,22 +14,20 @@ Public Module utility
     
     Sub StartQBSession(ByVal v_filename As String)
         
-        Dim m_AppID As String
-        Dim m_AppName As String
-        Dim m_Mode As Integer
+        Dim appID As String
+        Dim appName As String
         'start a session with quickbooks and store the ticket
         If _ticket = "" Then
-            m_AppID = My.Settings.QuickBooksApplicationId
-            m_AppName = My.Settings.QuickBooksApplicationName
+            appID = My.Settings.QuickBooksApplicationId
+            appName = My.Settings.QuickBooksApplicationName
 
             _companyfilename = v_filename
-            m_Mode = 2
             'start 
             If g_RP Is Nothing Then
                 g_RP = New RequestProcessor
                 Try
-                    g_RP.OpenConnection(m_AppID, m_AppName)
-                    _ticket = g_RP.BeginSession(_companyfilename, CType(m_Mode, QBFileMode))
+                    g_RP.OpenConnection(appID, appName)
+                    _ticket = g_RP.BeginSession(_companyfilename, QBFileMode.qbFileOpenDoNotCare)
                 Catch
                     ' A failed start leaves no processor behind, so the next call starts again.
                     g_RP = Nothing
@@ -44,16 +42,16 @@ Public Module utility
 
     Public Function EndQBSession() As Boolean
         'close the real quickbooks connection
-        Dim t As String
+        Dim ticket As String
         Try
 
             ' The ticket is cleared before ending the session, so CheckTicket reports no session
             ' even if EndSession throws.
-            t = _ticket
+            ticket = _ticket
             _ticket = ""
-            If t <> "" Then
+            If ticket <> "" Then
                 Try
-                    g_RP.EndSession(t)
+                    g_RP.EndSession(ticket)
                 Finally
                     g_RP.CloseConnection()
                 End Try
