@@ -138,13 +138,9 @@ Public Class qb
         Dim xmlResultDoc As XmlDocument
         Dim nodeResults As XmlNode
         Dim xmlResults As String
-        Dim invDesc As String = "RalreZo POS charges"
-        Dim respose As String
-        Dim res As Boolean
         Dim itemListID As String
 
         xmlResultDoc = New XmlDocument
-        Dim emptyNode As XmlNode = New XmlDocument
 
         'First check if the Invoice exists
         Me.attrIndex = 0
@@ -249,13 +245,9 @@ Public Class qb
         Dim xmlResultDoc As XmlDocument
         Dim nodeResults As XmlNode
         Dim xmlResults As String
-        Dim invDesc As String
-        Dim respose As String
-        Dim res As Boolean
         Dim itemListID As String
 
         xmlResultDoc = New XmlDocument
-        Dim emptyNode As XmlNode = New XmlDocument
 
         'First check if the CreditMemo exists
         Me.attrIndex = 0
@@ -346,13 +338,8 @@ Public Class qb
         Dim xmlResultDoc As XmlDocument
         Dim nodeResults As XmlNode
         Dim xmlResults As String
-        Dim invDesc As String
-        Dim respose As String
-        Dim res As Boolean
-        Dim itemListID As String
 
         xmlResultDoc = New XmlDocument
-        Dim emptyNode As XmlNode = New XmlDocument
 
         'First check if the Payment exists
         Me.attrIndex = 0
@@ -613,7 +600,6 @@ Public Class qb
         Dim req As qbxml = New qbxml
         Dim nodeResults As XmlNode
         Dim xmlResults As String
-        Dim itemListID As String
         Dim response As String
 
         Dim xmlResultDoc As XmlDocument
