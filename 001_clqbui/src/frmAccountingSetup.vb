@@ -398,19 +398,19 @@ Partial Public Class frmAccountingSetup
         Try
             info = wsAccounting.WSLogin(email, pass)
         Catch exc As SoapException
-            Dim ex As String
-            Dim str As String
+            Dim message As String
+            Dim target As String
 
             ' The service puts its error in an ExceptionDetails element. The known bad-login text
             ' is matched exactly to show a friendlier message.
-            str = exc.Detail("ExceptionDetails").Item("ExceptionTarget").InnerText
-            ex = exc.Detail("ExceptionDetails").Item("ExceptionMessage").InnerText
+            target = exc.Detail("ExceptionDetails").Item("ExceptionTarget").InnerText
+            message = exc.Detail("ExceptionDetails").Item("ExceptionMessage").InnerText
 
-            If ex = "Invalid RalreZo Logon parameters" Then
+            If message = "Invalid RalreZo Logon parameters" Then
                 MessageBox.Show("Logon credentials are invalid. Please check your email and / or password and try again.", "Invalid Logon.", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
             Else
-                MessageBox.Show(ex, "Invalid Logon.", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show(message, "Invalid Logon.", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
             End If
 
@@ -479,7 +479,6 @@ Partial Public Class frmAccountingSetup
             Dim store As zennovan.obvilix.Store
             Dim x As Int32
             For x = 0 To lstAvailable.Items.Count - 1
-                store = New zennovan.obvilix.Store
                 store = lstAvailable.Items.Item(x)
                 If Not zennovan.utility.g_application.Contains(store) Then _
                     stoList.Add(store)
@@ -698,7 +697,6 @@ Partial Public Class frmAccountingSetup
         If _debitColorNoChange Then Exit Sub
 
         Dim item As Microsoft.VisualBasic.PowerPacks.DataRepeaterItem = e.DataRepeaterItem
-        Dim draw As Boolean = False
         Dim account = _debitAccounts(item.ItemIndex)
 
         item.BackColor = Color.Red
@@ -739,7 +737,6 @@ Partial Public Class frmAccountingSetup
         If _creditColorNoChange Then Exit Sub
 
         Dim item As Microsoft.VisualBasic.PowerPacks.DataRepeaterItem = e.DataRepeaterItem
-        Dim draw As Boolean = False
         Dim account = _creditAccounts(item.ItemIndex)
 
         item.BackColor = Color.Red
@@ -833,16 +830,11 @@ Partial Public Class frmAccountingSetup
 
 
     Private Sub btnClearCredits_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnClearCredits.Click
-        Dim btn As Button = DirectCast(sender, Button)
-
         ClearDRSelection(DirectCast(sender, Button), cboQBIncome.Name)
 
     End Sub
 
     Private Sub btnClearDebits_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnClearDebits.Click
-        Dim btn As Button = DirectCast(sender, Button)
-
-
         ClearDRSelection(DirectCast(sender, Button), cboQBOtherAssets.Name)
 
 
@@ -868,7 +860,7 @@ Partial Public Class frmAccountingSetup
 
     End Sub
 
-    Private Sub tbAccounting_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tabAccounting.Click
+    Private Sub tabAccounting_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tabAccounting.Click
         ' Index 1 is the Chart of Accounts page.
         If tabAccounting.SelectedIndex = 1 Then
             LoadAccounts()
