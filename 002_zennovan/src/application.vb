@@ -277,7 +277,7 @@ Partial Public Class application
             'Corporate ID
             v_xmlwriter.WriteStartElement("CorporateID")
             If _corporateID IsNot Nothing Then
-                v_xmlwriter.WriteString(_corporateID.ToString)
+                v_xmlwriter.WriteString(_corporateID)
             Else
                 ' A missing corporate ID is stored as "0".
                 v_xmlwriter.WriteString("0")
@@ -292,7 +292,7 @@ Partial Public Class application
             'SalesTaxAcount
             v_xmlwriter.WriteStartElement("SalesTaxAccount")
             If _salestaxaccount IsNot Nothing Then
-                v_xmlwriter.WriteString(_salestaxaccount.ToString)
+                v_xmlwriter.WriteString(_salestaxaccount)
             Else
                 v_xmlwriter.WriteString("")
             End If
@@ -315,12 +315,12 @@ Partial Public Class application
                 Else
                     ' -1 is the same no-stores value that GetStores returns.
                     v_xmlwriter.WriteStartElement("Store")
-                    v_xmlwriter.WriteString(Convert.ToString(-1))
+                    v_xmlwriter.WriteString("-1")
                     v_xmlwriter.WriteEndElement()
                 End If
             Else
                 v_xmlwriter.WriteStartElement("Store")
-                v_xmlwriter.WriteString(Convert.ToString(-1))
+                v_xmlwriter.WriteString("-1")
                 v_xmlwriter.WriteEndElement()
             End If
             v_xmlwriter.WriteEndElement()
@@ -415,7 +415,6 @@ Partial Public Class application
 
     Public ReadOnly Property ReadyToSynchronize As Boolean
         Get
-            Dim lastRunDateConverted As Date = Convert.ToDateTime(LastRunDate)
             Dim frequency As String = SynchFrequency
             Dim dateObject As System.DateTime = System.DateTime.Now
             Dim invokeSynchronization = False
@@ -429,24 +428,24 @@ Partial Public Class application
                 Case "Hourly"
                     ' E.g. last run at 10:15 means a sync is due from 11:15. A never-run MinValue
                     ' date is always due.
-                    If DateAdd(DateInterval.Hour, 1, lastRunDateConverted) <= dateObject Then
+                    If DateAdd(DateInterval.Hour, 1, LastRunDate) <= dateObject Then
                         invokeSynchronization = True
                     End If
 
                 Case "Daily"
-                    If DateAdd(DateInterval.Day, 1, lastRunDateConverted) <= dateObject Then
+                    If DateAdd(DateInterval.Day, 1, LastRunDate) <= dateObject Then
                         invokeSynchronization = True
                     End If
 
                 Case "Weekly"
-                    If DateAdd(DateInterval.Day, 7, lastRunDateConverted) <= dateObject Then
+                    If DateAdd(DateInterval.Day, 7, LastRunDate) <= dateObject Then
                         invokeSynchronization = True
                     End If
 
                 Case "Monthly"
                     ' Adding a month clamps to the month's end, so a run on Jan 31 is next due on
                     ' Feb 28 or Feb 29.
-                    If DateAdd(DateInterval.Month, 1, lastRunDateConverted) <= dateObject Then
+                    If DateAdd(DateInterval.Month, 1, LastRunDate) <= dateObject Then
                         invokeSynchronization = True
                     End If
 
